@@ -6,7 +6,8 @@ Imports System.Text
 Imports System.Data.OracleClient
 
 ''' <summary>
-''' A hidden, disabled host form. It shows the range form modally from Shown and handles its events.
+''' A hidden host form (not disabled: Mono never closes a disabled form). It shows the range form
+''' modally from Shown and handles its events.
 ''' Data comes through gFrmモニター明細; output goes through mFrmRptPrint, or through gobjCommDB for CSV.
 ''' </summary>
 Public Class mFrmMT2802
@@ -255,6 +256,8 @@ Public Class mFrmMT2802
         mstrCommand = Command()
 
         subXml_画面定義_Read()      'XMLデータ読込み
+        ' A bad definition has closed this form, and FormClosed has released the shared objects.
+        If gobjCommDB Is Nothing Then Exit Sub
 
         gobjSystm.subシステム_Clear_All()
         ' The company settings are read for the company set above. Only entry 0 is used.
@@ -312,6 +315,9 @@ Public Class mFrmMT2802
 #Region "初期処理"
         Dim intI As Integer
 
+        ' Mono still raises Shown after Load has closed this form.
+        If gFrmプリント範囲 Is Nothing Then Exit Sub
+
         With gFrmプリント範囲
             ' The handlers are added before ShowDialog, so events raised while the range form is
             ' open come back to this form.
@@ -363,7 +369,7 @@ Public Class mFrmMT2802
 
             'ヘッダー項目
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
-            .CntHP.mcntHP_NAME(1) = gstrName
+            .CntHP.mcntHP_NAME(1) = gstrIni名称
             .CntHP.mcntHP_NAME(2) = gstrVER
             .CntHP.mcntHP_NAME(3) = "店舗番号:"
             .CntHP.mcntHP_NAME(4) = Format(gintIni店舗, "####0")
@@ -2035,7 +2041,8 @@ Public Class mFrmMT2802
                     glngIni担当者 = .glngIni担当者
 
                     .Close()
-                    Me.Close()
+                    ' This form closes in Shown once ShowDialog returns; closed here, inside the
+                    ' range form's modal loop, Mono's message loop would never end.
 
                 Case gintF05        '新規
 
