@@ -242,6 +242,13 @@ Public Class Frmプリント範囲
         End If
     End Sub
 
+    ''' <summary>
+    ''' A box that fails its check doesn't keep the form from closing.
+    ''' </summary>
+    Private Sub Frmプリント範囲_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
+        e.Cancel = False
+    End Sub
+
     Private Sub Frmプリント範囲_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         RaiseEvent Frmプリント範囲_Disp_New_Go()
         RaiseEvent Frmプリント範囲_ShownGo()
@@ -452,7 +459,7 @@ Public Class CntFunction
         Me.Dock = DockStyle.Bottom
         Me.Height = 120
         For intI As Integer = 1 To 24
-            mbtnF(intI) = New Button With {.Tag = intI, .CausesValidation = False, .TabStop = False}
+            mbtnF(intI) = New FkeyButton With {.Tag = intI}
             mbtnF(intI).SetBounds(8 + ((intI - 1) Mod 12) * 84, 4 + ((intI - 1) \ 12) * 42, 80, 38)
             AddHandler mbtnF(intI).Click, Sub(sender As Object, e As EventArgs) RaiseEvent FP_Click(CInt(CType(sender, Control).Tag))
             Me.Controls.Add(mbtnF(intI))
@@ -462,6 +469,17 @@ Public Class CntFunction
         mpgbBar.SetBounds(720, 92, 296, 20)
         Me.Controls.AddRange({mlblMsg, mpgbBar})
     End Sub
+
+    ''' <summary>
+    ''' A key that takes no focus, so that a click reaches it while a box fails its check.
+    ''' </summary>
+    Private Class FkeyButton
+        Inherits Button
+
+        Public Sub New()
+            Me.SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
 
     Public Sub mcntFP_Init()
         For intI As Integer = 0 To 24

@@ -5,7 +5,7 @@
 Public Class RangeTests
 
     <Fact>
-    Public Sub A_bad_date_or_From_after_To_shows_its_guidance_and_F5_to_F8_give_message_17_until_corrected()
+    Public Sub A_bad_date_or_From_after_To_shows_its_guidance_and_F5_to_F8_give_message_17_until_corrected_while_F1_still_ends()
         Dim lstMsg As New List(Of String)
         Dim blnFocus As Boolean
 
@@ -32,6 +32,8 @@ Public Class RangeTests
                                S("DialogForm", Sub(f) f.Close()),
                                S("Frmプリント範囲", Sub(f)
                                                    lstMsg.Add(fncMsgLine(f))
+                                                   CType(f, Frmプリント範囲).txt日付From.Focus()
+                                                   CType(f, Frmプリント範囲).txt日付From.Text = "2026/13/45"
                                                    subKey(f, 1)
                                                End Sub)))
 

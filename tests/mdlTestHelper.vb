@@ -95,10 +95,15 @@ Public Module mdlTestHelper
     End Function
 
     ''' <summary>
-    ''' Presses function key intKey (13 to 24: Shift+F1 to F12) on the range form's key panel.
+    ''' Clicks function key intKey (13 to 24: Shift+F1 to F12) on the range form's key panel; the
+    ''' keys take no focus, so PerformClick doesn't reach them.
     ''' </summary>
     Public Sub subKey(ByVal frm As Form, ByVal intKey As Integer)
-        CType(frm, Frmプリント範囲).CntFP.mbtnF(intKey).PerformClick()
+        Dim btn As Button = CType(frm, Frmプリント範囲).CntFP.mbtnF(intKey)
+
+        If btn.Enabled Then
+            GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(btn, {EventArgs.Empty})
+        End If
     End Sub
 
     Public Sub subDate(ByVal frm As Form, ByVal strFrom As String, ByVal strTo As String)
