@@ -81,7 +81,8 @@ Public Class ReportTests
                                S("Frmプリント範囲", Sub(f) subKey(f, 1))))
 
         Assert.True(lstPage.Count > 1)
-        Assert.Equal("2|頁|店舗", fncPageNo(lstPage(1)).Substring(0, 6))
+        Assert.Equal({"2", "頁"}, fncPageNo(lstPage(1)).Split("|"c).Take(2))
+        Assert.DoesNotContain("/", lstPage(1))
     End Sub
 
     ''' <summary>
