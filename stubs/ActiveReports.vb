@@ -240,7 +240,7 @@ Namespace DataDynamics.ActiveReports
                 Exit Sub
             End If
 
-            If mpage Is Nothing OrElse msngY + sec.Height > Document.fncBodyHeight - fncHeight(Of PageFooter)() Then
+            If mpage Is Nothing OrElse msngY + sec.Height > Document.fncBodyHeight - Sections.OfType(Of PageFooter).Sum(Function(secFoot) secFoot.Height) Then
                 If mpage IsNot Nothing Then
                     subEndPage(dicValue)
                 End If
@@ -276,10 +276,6 @@ Namespace DataDynamics.ActiveReports
                 sec.subFormat()
             End If
         End Sub
-
-        Private Function fncHeight(Of T As Section)() As Single
-            Return Sections.OfType(Of T).Sum(Function(sec) sec.Height)
-        End Function
     End Class
 
     ''' <summary>

@@ -201,13 +201,14 @@ Public Class Frmプリント範囲
             End If
             btn(intJ).Text = CallByName(udt, "mstrchkNm" & intJ, CallType.Get)
             btn(intJ).SetBounds(CallByName(udt, "mintchkNm" & intJ & "_X", CallType.Get), CallByName(udt, "mintchkNm" & intJ & "_Y", CallType.Get), 140, 24)
-            btn(intJ).Visible = CallByName(udt, "mblnchkNm" & intJ & "Flag", CallType.Get)
+            Dim blnShow As Boolean = CallByName(udt, "mblnchkNm" & intJ & "Flag", CallType.Get)
+            btn(intJ).Visible = blnShow
             btn(intJ).Tag = intJ
             grp.Controls.Add(btn(intJ))
 
             If blnRadio Then
                 AddHandler CType(btn(intJ), RadioButton).CheckedChanged, Sub(sender As Object, e As EventArgs) subRbn_Chg(intGroup, CType(sender, RadioButton))
-                If udt.mintFlag = 1 And gintRbn_Type(intGroup) = 0 And btn(intJ).Visible Then
+                If udt.mintFlag = 1 And gintRbn_Type(intGroup) = 0 And blnShow Then
                     CType(btn(intJ), RadioButton).Checked = True
                 End If
             Else
