@@ -85,6 +85,27 @@ Public Class ReportTests
         Assert.DoesNotContain("/", lstPage(1))
     End Sub
 
+    <Fact>
+    Public Sub A_radio_group_on_in_the_definition_starts_on_its_first_option_and_the_report_names_it()
+        Dim lstPage As List(Of List(Of String)) = Nothing
+        Dim strDef As String
+
+        fncPrepare()
+        fncRun(S("Frmプリント範囲", Sub(f) subKey(f, 1)))
+        strDef = File.ReadAllText(gstrDefFile, gencSJIS).Replace("Dummy,0,期間指定", "Dummy,1,期間指定")
+
+        fncPrepare()
+        File.WriteAllText(gstrDefFile, strDef, gencSJIS)
+        Assert.Equal(0, fncRun(fncAll(5),
+                               S("mFrmRptPrint", Sub(f)
+                                                    lstPage = fncPages(f)
+                                                    f.Close()
+                                                End Sub),
+                               S("Frmプリント範囲", Sub(f) subKey(f, 1))))
+
+        Assert.Contains(lstPage(0), Function(t) t.StartsWith("期間指定") AndAlso t.EndsWith("  日 次"))
+    End Sub
+
     ''' <summary>
     ''' The default printer here is the cups-pdf printer, which writes each job as a PDF in ~/PDF.
     ''' </summary>
