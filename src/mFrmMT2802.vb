@@ -2010,7 +2010,7 @@ Public Class mFrmMT2802
     ''' False.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        ' A new report form is made for each key press. It is shown at most once and dropped
+        ' A new report form is made for each key press. It is shown at most once and disposed
         ' afterwards.
         Dim gcls As New mFrmRptPrint
         Dim intFileSta As Integer
@@ -2031,7 +2031,7 @@ Public Class mFrmMT2802
                 Case gintF17
                     gfrm = New FrmMT2802_設定
                     gfrm.ShowDialog()
-                    gfrm = Nothing
+                    gfrm.Dispose()
                     .CntFP.cntsubFP_Disp(1)
 
                 Case gintF01
@@ -2052,7 +2052,7 @@ Public Class mFrmMT2802
 
                             gcls.ShowDialog()
 
-                            gcls = Nothing
+                            gcls.Dispose()
                         End If
 
                     End If
@@ -2076,7 +2076,7 @@ Public Class mFrmMT2802
                             gFrmプリント範囲.CntFP.Refresh()
 
                             gcls.ShowDialog()
-                            gcls = Nothing
+                            gcls.Dispose()
 
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -2107,7 +2107,7 @@ Public Class mFrmMT2802
                             If intFileSta = 0 Then
                                 gintPrintType = 3   ' PDF 
                                 gcls.ShowDialog()
-                                gcls = Nothing
+                                gcls.Dispose()
                             End If
 
                         Else

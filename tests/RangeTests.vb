@@ -128,10 +128,12 @@ Public Class RangeTests
     <Fact>
     Public Sub Shift_F5_saves_the_chosen_printer_in_the_definition_and_the_next_start_shows_it()
         Dim strPrinter As String = ""
+        Dim frmSet As Form = Nothing
 
         fncPrepare()
         Assert.Equal(0, fncRun(S("Frmプリント範囲", Sub(f) subKey(f, 17)),
                                S("FrmMT2802_設定", Sub(f)
+                                                    frmSet = f
                                                     f.Controls.OfType(Of ListBox).Single.SelectedItem = "PDF"
                                                     subOK(f)
                                                 End Sub),
@@ -140,6 +142,7 @@ Public Class RangeTests
                                                    subKey(f, 1)
                                                End Sub)))
         Assert.Equal("PDF", strPrinter)
+        Assert.True(frmSet.IsDisposed)
         Assert.Contains("<Xmlプリンター>PDF</Xmlプリンター>", File.ReadAllText(gstrDefFile, gencSJIS))
 
         Dim strDef As String = File.ReadAllText(gstrDefFile, gencSJIS)

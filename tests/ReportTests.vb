@@ -28,9 +28,11 @@ Public Class ReportTests
         Dim strOut As String = fncPrepare()
         Dim lstPage As List(Of List(Of String)) = Nothing
         Dim strName As String = "", strMsg As String = "", strMsgCancel As String = ""
+        Dim frmPrint As Form = Nothing
 
         Assert.Equal(0, fncRun(fncAll(5),
                                S("mFrmRptPrint", Sub(f)
+                                                    frmPrint = f
                                                     lstPage = fncPages(f)
                                                     f.Close()
                                                 End Sub),
@@ -61,6 +63,7 @@ Public Class ReportTests
         Next
         Assert.DoesNotContain("電子マネー", lstAll.Skip(lstAll.IndexOf("102")).TakeWhile(Function(t) t <> "201"))
 
+        Assert.True(frmPrint.IsDisposed)
         Assert.Equal("取置一覧表_MT2802.PDF", strName)
         Assert.Equal("ＰＤＦ作成が終了しました。", strMsg)
         Assert.Equal(lstPage.Count, PdfSharp.Pdf.IO.PdfReader.Open(Path.Combine(strOut, "first.PDF"), PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import).PageCount)
