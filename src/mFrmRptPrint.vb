@@ -29,11 +29,12 @@ Public Class mFrmRptPrint
                 mViewer.Document = rpt.Document
             Case 2
                 rpt.Document.Print(gstrPrinterNm)
-                Me.Close()
+                ' Ends the modal loop; Close() is dropped on Mono while the window below is still active.
+                Me.DialogResult = DialogResult.OK
             Case 3
                 Dim pdf As New Export.Pdf.PdfExport
                 pdf.Export(rpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
-                Me.Close()
+                Me.DialogResult = DialogResult.OK
         End Select
     End Sub
 

@@ -98,7 +98,8 @@ Public Class Frmモニター明細
         sub取置_Get()
 
         mblnEnd = True
-        Me.Close()
+        ' Ends the modal loop; Close() is dropped on Mono while the window below is still active.
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     Private Sub Frmモニター明細_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
