@@ -23,6 +23,21 @@ Public Class ReportTests
         Return String.Join("|", lstText.Skip(lstText.FindIndex(Function(t) t.StartsWith("印字日時")) + 1).Take(4))
     End Function
 
+    ''' <summary>
+    ''' Previews every hold with F5, then ends with F1; returns the texts of each page.
+    ''' </summary>
+    Private Function fncPreview() As List(Of List(Of String))
+        Dim lstPage As List(Of List(Of String)) = Nothing
+
+        Assert.Equal(0, fncRun(fncAll(5),
+                               S("mFrmRptPrint", Sub(f)
+                                                    lstPage = fncPages(f)
+                                                    f.Close()
+                                                End Sub),
+                               S("Frmプリント範囲", Sub(f) subKey(f, 1))))
+        Return lstPage
+    End Function
+
     <Fact>
     Public Sub F5_previews_the_report_and_F7_saves_the_same_pages_as_PDF_or_nothing_on_cancel()
         Dim strOut As String = fncPrepare()
@@ -73,15 +88,8 @@ Public Class ReportTests
 
     <Fact>
     Public Sub With_XmlTotalPage_1_the_page_header_shows_the_running_page_number_alone()
-        Dim lstPage As List(Of List(Of String)) = Nothing
-
         fncPrepare(Sub(c) c.Xml初期設定.XmlTotalPage = 1)
-        Assert.Equal(0, fncRun(fncAll(5),
-                               S("mFrmRptPrint", Sub(f)
-                                                    lstPage = fncPages(f)
-                                                    f.Close()
-                                                End Sub),
-                               S("Frmプリント範囲", Sub(f) subKey(f, 1))))
+        Dim lstPage As List(Of List(Of String)) = fncPreview()
 
         Assert.True(lstPage.Count > 1)
         Assert.Equal({"2", "頁"}, fncPageNo(lstPage(1)).Split("|"c).Take(2))
@@ -90,7 +98,6 @@ Public Class ReportTests
 
     <Fact>
     Public Sub A_radio_group_on_in_the_definition_starts_on_its_first_option_and_the_report_names_it()
-        Dim lstPage As List(Of List(Of String)) = Nothing
         Dim strDef As String
 
         fncPrepare()
@@ -99,12 +106,7 @@ Public Class ReportTests
 
         fncPrepare()
         File.WriteAllText(gstrDefFile, strDef, gencSJIS)
-        Assert.Equal(0, fncRun(fncAll(5),
-                               S("mFrmRptPrint", Sub(f)
-                                                    lstPage = fncPages(f)
-                                                    f.Close()
-                                                End Sub),
-                               S("Frmプリント範囲", Sub(f) subKey(f, 1))))
+        Dim lstPage As List(Of List(Of String)) = fncPreview()
 
         Assert.Contains(lstPage(0), Function(t) t.StartsWith("期間指定") AndAlso t.EndsWith("  日 次"))
     End Sub
