@@ -388,66 +388,66 @@ Public Class mFrmMT2802
             .CntFP.mcntFP_Init()
 
             .CntFP.mcntFPintF_FUNC(0) = True
-            .CntFP.mcntFPintF_FUNC(1) = True
-            .CntFP.mcntFPstrL_NAME(1) = "F1"
-            .CntFP.mcntFPstrB_NAME(1) = "終了"
-            .CntFP.mcntFPcolBColor(1) = System.Drawing.Color.LightCoral
-            .CntFP.mcntFPcolFColor(1) = System.Drawing.Color.Black
+            .CntFP.mcntFPintF_FUNC(gintF01) = True
+            .CntFP.mcntFPstrL_NAME(gintF01) = "F1"
+            .CntFP.mcntFPstrB_NAME(gintF01) = "終了"
+            .CntFP.mcntFPcolBColor(gintF01) = System.Drawing.Color.LightCoral
+            .CntFP.mcntFPcolFColor(gintF01) = System.Drawing.Color.Black
 
-            .CntFP.mcntFPintF_FUNC(3) = False
-            .CntFP.mcntFPstrL_NAME(3) = "F3"
-            .CntFP.mcntFPstrB_NAME(3) = "中止"
-            .CntFP.mcntFPcolBColor(3) = System.Drawing.Color.LightPink
-            .CntFP.mcntFPcolFColor(3) = System.Drawing.Color.Red
+            .CntFP.mcntFPintF_FUNC(gintF03) = False
+            .CntFP.mcntFPstrL_NAME(gintF03) = "F3"
+            .CntFP.mcntFPstrB_NAME(gintF03) = "中止"
+            .CntFP.mcntFPcolBColor(gintF03) = System.Drawing.Color.LightPink
+            .CntFP.mcntFPcolFColor(gintF03) = System.Drawing.Color.Red
 
-            .CntFP.mcntFPintF_FUNC(5) = True
-            .CntFP.mcntFPstrL_NAME(5) = "F5"
-            .CntFP.mcntFPstrB_NAME(5) = "表示"
-            .CntFP.mcntFPcolBColor(5) = gcolB表示
-            .CntFP.mcntFPcolFColor(5) = gcolF表示
+            .CntFP.mcntFPintF_FUNC(gintF05) = True
+            .CntFP.mcntFPstrL_NAME(gintF05) = "F5"
+            .CntFP.mcntFPstrB_NAME(gintF05) = "表示"
+            .CntFP.mcntFPcolBColor(gintF05) = gcolB表示
+            .CntFP.mcntFPcolFColor(gintF05) = gcolF表示
 
-            .CntFP.mcntFPintF_FUNC(6) = True
-            .CntFP.mcntFPstrL_NAME(6) = "F6"
-            .CntFP.mcntFPstrB_NAME(6) = "即印字"
-            .CntFP.mcntFPcolBColor(6) = gcolB即印字
-            .CntFP.mcntFPcolFColor(6) = gcolF即印字
+            .CntFP.mcntFPintF_FUNC(gintF06) = True
+            .CntFP.mcntFPstrL_NAME(gintF06) = "F6"
+            .CntFP.mcntFPstrB_NAME(gintF06) = "即印字"
+            .CntFP.mcntFPcolBColor(gintF06) = gcolB即印字
+            .CntFP.mcntFPcolFColor(gintF06) = gcolF即印字
 
-            .CntFP.mcntFPintF_FUNC(7) = True
-            .CntFP.mcntFPstrL_NAME(7) = "F7"
-            .CntFP.mcntFPstrB_NAME(7) = "ＰＤＦ"
-            .CntFP.mcntFPcolBColor(7) = gcolBＰＤＦ
-            .CntFP.mcntFPcolFColor(7) = gcolFＰＤＦ
+            .CntFP.mcntFPintF_FUNC(gintF07) = True
+            .CntFP.mcntFPstrL_NAME(gintF07) = "F7"
+            .CntFP.mcntFPstrB_NAME(gintF07) = "ＰＤＦ"
+            .CntFP.mcntFPcolBColor(gintF07) = gcolBＰＤＦ
+            .CntFP.mcntFPcolFColor(gintF07) = gcolFＰＤＦ
 
-            .CntFP.mcntFPintF_FUNC(8) = True
-            .CntFP.mcntFPstrL_NAME(8) = "F8"
-            .CntFP.mcntFPstrB_NAME(8) = "ＣＳＶ"
-            .CntFP.mcntFPcolBColor(8) = gcolBＣＳＶ
-            .CntFP.mcntFPcolFColor(8) = gcolFＣＳＶ
+            .CntFP.mcntFPintF_FUNC(gintF08) = True
+            .CntFP.mcntFPstrL_NAME(gintF08) = "F8"
+            .CntFP.mcntFPstrB_NAME(gintF08) = "ＣＳＶ"
+            .CntFP.mcntFPcolBColor(gintF08) = gcolBＣＳＶ
+            .CntFP.mcntFPcolFColor(gintF08) = gcolFＣＳＶ
 
-            .CntFP.mcntFPintF_FUNC(9) = False
-            .CntFP.mcntFPstrL_NAME(9) = "F9"
-            .CntFP.mcntFPstrB_NAME(9) = "再分析"
-            .CntFP.mcntFPcolBColor(9) = gcolBＣＳＶ
-            .CntFP.mcntFPcolFColor(9) = gcolFＣＳＶ
+            .CntFP.mcntFPintF_FUNC(gintF09) = False
+            .CntFP.mcntFPstrL_NAME(gintF09) = "F9"
+            .CntFP.mcntFPstrB_NAME(gintF09) = "再分析"
+            .CntFP.mcntFPcolBColor(gintF09) = gcolBＣＳＶ
+            .CntFP.mcntFPcolFColor(gintF09) = gcolFＣＳＶ
 
-            .CntFP.mcntFPintF_FUNC(12) = False
-            .CntFP.mcntFPstrL_NAME(12) = "F12"
-            .CntFP.mcntFPstrB_NAME(12) = "実行"
-            .CntFP.mcntFPcolBColor(12) = Color.White
-            .CntFP.mcntFPcolFColor(12) = Color.Black
+            .CntFP.mcntFPintF_FUNC(gintF12) = False
+            .CntFP.mcntFPstrL_NAME(gintF12) = "F12"
+            .CntFP.mcntFPstrB_NAME(gintF12) = "実行"
+            .CntFP.mcntFPcolBColor(gintF12) = Color.White
+            .CntFP.mcntFPcolFColor(gintF12) = Color.Black
 
 
-            .CntFP.mcntFPintF_FUNC(13) = False
-            .CntFP.mcntFPstrL_NAME(13) = "F1 "
-            .CntFP.mcntFPstrB_NAME(13) = "担当者"
-            .CntFP.mcntFPcolBColor(13) = Color.LightGray
-            .CntFP.mcntFPcolFColor(13) = Color.Black
+            .CntFP.mcntFPintF_FUNC(gintF13) = False
+            .CntFP.mcntFPstrL_NAME(gintF13) = "F1 "
+            .CntFP.mcntFPstrB_NAME(gintF13) = "担当者"
+            .CntFP.mcntFPcolBColor(gintF13) = Color.LightGray
+            .CntFP.mcntFPcolFColor(gintF13) = Color.Black
 
-            .CntFP.mcntFPintF_FUNC(17) = False
-            .CntFP.mcntFPstrL_NAME(17) = "F5 "
-            .CntFP.mcntFPstrB_NAME(17) = "設定"
-            .CntFP.mcntFPcolBColor(17) = Color.LightGray
-            .CntFP.mcntFPcolFColor(17) = Color.Black
+            .CntFP.mcntFPintF_FUNC(gintF17) = False
+            .CntFP.mcntFPstrL_NAME(gintF17) = "F5 "
+            .CntFP.mcntFPstrB_NAME(gintF17) = "設定"
+            .CntFP.mcntFPcolBColor(gintF17) = Color.LightGray
+            .CntFP.mcntFPcolFColor(gintF17) = Color.Black
 
 
             ' Copies the flags set above into Fkey for F1 to F24. The lines below then override
