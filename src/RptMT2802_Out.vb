@@ -582,7 +582,6 @@ Public Class RptMT2802_Out
     Private Sub sub検索条件設定処理()    '2005/04/28
         Dim dtbwork As New DataTable
         Dim dtbtitletmp As DataTable
-        Dim rowtitle As DataRow         '追加レコード
         Dim dvw As DataView
         Dim strSort As String = " POSY " ' ソート文字作成
         ' This local i shadows the field i, so the detail banding counter is not touched here.
@@ -709,7 +708,6 @@ Public Class RptMT2802_Out
         End If
 
         '帳票ヘッダー設定処理 **************************************************************************************
-        Dim intWork As Integer
         Dim intLHNo As Integer
         '店舗計項目
         intLHNo = 1

@@ -815,11 +815,8 @@ Public Class mFrmMT2802
     '*  チェックボックス項目を設定
     '*
     '************************************************************************************************
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
         ' CBool reads "1" and "0" as numbers, giving True and False.
-        Dim intIndex As Integer
-
-        intIndex = intI
 
         gudtチェックボックス項目Data(intIndex).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(intIndex).mstrGbxNm = strData(2)
@@ -874,11 +871,7 @@ Public Class mFrmMT2802
     '*  ラジオボックス項目を設定
     '*
     '************************************************************************************************
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim intIndex As Integer
-
-        intIndex = intI
-
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
         gudtラジオボックス項目Data(intIndex).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(intIndex).mstrGbxNm = strData(2)
         gudtラジオボックス項目Data(intIndex).mintLocationX = CInt(strData(3))
@@ -932,13 +925,10 @@ Public Class mFrmMT2802
     '*  各項目定義を変換する
     '*
     '************************************************************************************************
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
         ' Fields 1 to 18 are name, flag, key, X, Y, index, tab stop, home, order, note flag, note
         ' text, ToTxtFlag, From, To, max bytes, copy flag, Memo1 and Memo2. At least 19 fields are
         ' needed.
-        Dim intIndex As Integer
-
-        intIndex = intI
 
         gudt項目Data(intIndex).mstrName = strData(1)
         gudt項目Data(intIndex).mintFlag = CInt(strData(2))
@@ -964,7 +954,7 @@ Public Class mFrmMT2802
 
         ' Item 16 (品番) is alphanumeric, so its From and To stay strings; CLng on them would throw.
         ' Every other item must have numeric From and To.
-        If intI = 16 Then
+        If intIndex = 16 Then
             gudt項目Data(intIndex).mstrInitFrom = strData(13)
             gudt項目Data(intIndex).mstrInitTo = strData(14).Trim
         Else
@@ -1016,12 +1006,9 @@ Public Class mFrmMT2802
     '*  処理タイプ:   gudt帳票ヘッダー項目Data()
     '*
     '************************************************************************************************
-    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
+    Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intIndex As Integer)
         ' Fields 1 to 30 go into mstrHeaderNm1 to 30. A string with fewer than 31 fields throws
         ' IndexOutOfRangeException.
-        Dim intIndex As Integer
-
-        intIndex = intI
 
         gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm1 = strData(1)
         gudt帳票ヘッダー項目Data(intIndex).mstrHeaderNm2 = strData(2)
@@ -1221,7 +1208,6 @@ Public Class mFrmMT2802
     ''' 22; any other value shows message 20.
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFileNm As String
         Dim intStatus As Integer
 
         With gobjCommDB
@@ -1246,7 +1232,6 @@ Public Class mFrmMT2802
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        strFileNm = gobjCommDB.mstrCSV_Write_File_Name
         intStatus = gobjCommDB.mintCSV_Write_Status
 
         If intStatus = 0 Then
@@ -2111,9 +2096,7 @@ Public Class mFrmMT2802
                             End If
 
                         Else
-                            With gobjCommDB
-                                gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
-                            End With
+                            gFrmプリント範囲.CntFP.mcntFPstrMsg = ""
 
                             .CntFP.cntsubFP_Disp(5)
 
@@ -2426,7 +2409,6 @@ Public Class mFrmMT2802
 
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFileNm As String = gobjCommDB.mstrCSV_Write_File_Name
         Dim intStatus As Integer = gobjCommDB.mintCSV_Write_Status
 
         If intStatus = 0 Then
