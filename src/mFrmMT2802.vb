@@ -340,21 +340,16 @@ Public Class mFrmMT2802
             '---------------------------------------------
             'Commandの値を子画面に引き渡す
             '---------------------------------------------
-            ReDim .gudtCommandData(gudtCommandData.Length)
-            ' Assigning an array copies only its reference, so the array made by ReDim is
-            ' discarded. Both forms then share the same arrays, and a change on either side is
-            ' seen by both.
+            ' Assigning an array copies only its reference, so both forms share the same arrays,
+            ' and a change on either side is seen by both.
             .gudtCommandData = gudtCommandData
             '---------------------------------------------
             'チェック項目Dataを子画面に引き渡す
             '---------------------------------------------
-            ReDim .gudtチェックボックス項目Data(gudtチェックボックス項目Data.Length)
             .gudtチェックボックス項目Data = gudtチェックボックス項目Data
 
-            ReDim .gudtラジオボックス項目Data(gudtラジオボックス項目Data.Length)
             .gudtラジオボックス項目Data = gudtラジオボックス項目Data
 
-            ReDim .gudt項目Data(gudt項目Data.Length)
             .gudt項目Data = gudt項目Data
 
             ' The title comes from Memo1 of item 0, the タイトル definition, with trailing blanks
