@@ -1992,9 +1992,9 @@ Public Class mFrmMT2802
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
         ' A new report form is made for each key press. It is shown at most once and disposed
         ' afterwards.
-        Dim gcls As New mFrmRptPrint
+        Dim frmRptPrint As New mFrmRptPrint
         Dim intFileSta As Integer
-        Dim gfrm As FrmMT2802_設定
+        Dim frm設定 As FrmMT2802_設定
 
         With gFrmプリント範囲
             ' Before any key is handled, the progress bar is reset to 0 of 20 and the message line
@@ -2009,9 +2009,9 @@ Public Class mFrmMT2802
             Select Case e
 
                 Case gintF17
-                    gfrm = New FrmMT2802_設定
-                    gfrm.ShowDialog()
-                    gfrm.Dispose()
+                    frm設定 = New FrmMT2802_設定
+                    frm設定.ShowDialog()
+                    frm設定.Dispose()
                     .CntFP.cntsubFP_Disp(1)
 
                 Case gintF01
@@ -2030,9 +2030,9 @@ Public Class mFrmMT2802
                         If Fncデータ取得実行() = True Then
                             gintPrintType = 1   ' Preview 
 
-                            gcls.ShowDialog()
+                            frmRptPrint.ShowDialog()
 
-                            gcls.Dispose()
+                            frmRptPrint.Dispose()
                         End If
 
                     End If
@@ -2055,8 +2055,8 @@ Public Class mFrmMT2802
 
                             gFrmプリント範囲.CntFP.Refresh()
 
-                            gcls.ShowDialog()
-                            gcls.Dispose()
+                            frmRptPrint.ShowDialog()
+                            frmRptPrint.Dispose()
 
                             With gobjCommDB
                                 If .FncGET_MSG(25, 25) = True Then
@@ -2082,12 +2082,12 @@ Public Class mFrmMT2802
 
                             ' The file dialog opens only after the data was fetched. Any status
                             ' other than 0 produces no report.
-                            intFileSta = subPDFFile_Out()
+                            intFileSta = fncPDFFile_Out()
 
                             If intFileSta = 0 Then
                                 gintPrintType = 3   ' PDF 
-                                gcls.ShowDialog()
-                                gcls.Dispose()
+                                frmRptPrint.ShowDialog()
+                                frmRptPrint.Dispose()
                             End If
 
                         Else
@@ -2392,7 +2392,7 @@ Public Class mFrmMT2802
     ''' dialog status. The caller produces the PDF only when the status is 0. Here status 1 and 2
     ''' show messages 22 and 23, not the 21 and 22 used for CSV.
     ''' </summary>
-    Private Function subPDFFile_Out() As Integer
+    Private Function fncPDFFile_Out() As Integer
         '--------------------
         '   ファイル名作成
         '--------------------
@@ -2461,9 +2461,9 @@ Public Class mFrmMT2802
         Dim strORDER_sql As String
         Dim intSDate_From As Integer
         Dim intSDate_To As Integer
-        Dim blnWork As Boolean
-        Dim blnWork2 As Boolean
-        Dim blnWork3 As Boolean
+        Dim blnKUBN_1 As Boolean
+        Dim blnKUBN_2 As Boolean
+        Dim blnKUBN_3 As Boolean
 
         Dim dtb As DataTable
         Dim vew As DataView
@@ -2482,9 +2482,9 @@ Public Class mFrmMT2802
 
         ' Passed on as gblnKUBN_1 to 3. KUBN 1, 2 and 3 are written as 取置中, 引渡済み and 取消 in the
         ' CSV.
-        blnWork = gFrmプリント範囲.chk1_1.Checked
-        blnWork2 = gFrmプリント範囲.chk1_2.Checked
-        blnWork3 = gFrmプリント範囲.chk1_3.Checked
+        blnKUBN_1 = gFrmプリント範囲.chk1_1.Checked
+        blnKUBN_2 = gFrmプリント範囲.chk1_2.Checked
+        blnKUBN_3 = gFrmプリント範囲.chk1_3.Checked
 
         'データ取得中メッセージ 
         With gobjCommDB
@@ -2550,9 +2550,9 @@ Public Class mFrmMT2802
                 .gPara基本(18).blnWhereFlag = True
                 .gintKUBN_Type = 1
 
-                .gblnKUBN_1 = blnWork
-                .gblnKUBN_2 = blnWork2
-                .gblnKUBN_3 = blnWork3
+                .gblnKUBN_1 = blnKUBN_1
+                .gblnKUBN_2 = blnKUBN_2
+                .gblnKUBN_3 = blnKUBN_3
 
                 '---------------------------
                 '   取得項目設定 ==========
