@@ -22,7 +22,7 @@ Public Class RptMT2802_Out
     ''' Row counter for the alternating detail background. DataInitialize sets it to 0, so the
     ''' initial 1 is never used for banding.
     ''' </summary>
-    Dim i As Integer = 1 '//背景色変更用
+    Dim mintBackColorCnt As Integer = 1 '//背景色変更用
 
     Dim mintGyo As Integer
     Dim mintDataMax As Integer    ' データ数（数字） 
@@ -31,7 +31,7 @@ Public Class RptMT2802_Out
     ''' report is created. The count is taken once at that point; rows added later are not printed,
     ''' and a Nothing table throws at construction.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain.Rows.Count   ' 店舗数
+    Dim mintDetailMax As Integer = gdtbMain.Rows.Count   ' 明細数
 
     Dim mintMaxPage As Integer    ' 最大ページ数
     Dim mintPage As Integer     ' ページカウント用
@@ -373,7 +373,7 @@ Public Class RptMT2802_Out
 
         ' Starting at 0 makes the first detail line white (0 Mod 2 = 0). The counter is not reset
         ' per slip or per store, so the banding runs on across the whole report.
-        i = 0
+        mintBackColorCnt = 0
         mintPage = 0
         mintGyo = 0
         mbln1LinePrint = True
@@ -390,7 +390,7 @@ Public Class RptMT2802_Out
         Me.Fields("TITLE").Value = gHeaderTitle
 
         '//プログレスバー最大値設定
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
@@ -398,11 +398,11 @@ Public Class RptMT2802_Out
     ''' Supplies one gdtbMain row per call. EOF = True ends the report, so with zero rows the first
     ''' call ends it and nothing is printed.
     ''' </summary>
-    Private Sub RptMT2802_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
+    Private Sub RptMT2802_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles MyBase.FetchData
 
-        ' mintI runs from 0 to mintDitailMax - 1. It is compared against the count taken at
+        ' mintI runs from 0 to mintDetailMax - 1. It is compared against the count taken at
         ' construction, not against the current gdtbMain.Rows.Count.
-        If mintI > (mintDitailMax - 1) Then
+        If mintI > (mintDetailMax - 1) Then
             eArgs.EOF = True
             Exit Sub
         End If
@@ -542,7 +542,7 @@ Public Class RptMT2802_Out
         End If
 
         ' mintI is counted after the row is read, so on the last row the progress value equals
-        ' mintDitailMax.
+        ' mintDetailMax.
         mintI += 1
 
         '//プログレスバー現在件数設定
@@ -564,14 +564,14 @@ Public Class RptMT2802_Out
         '//ポップアップ用のタイトル設定
         Me.Detail.AddBookmark("(店舗：" & Me.lblTENPO.Text & ")" & Me.lblTENPONM.Text & "\" & "(売上日付：" & Me.lblS_DATE.Text & ")" & "(Reg：" & Me.lblREGNO.Text & ")" & "(伝票番号：" & Me.lblDENP.Text & ")" & "(区分：" & Me.lblKUBNNM.Text & ")")
 
-        ' The band colour depends only on the running counter i, not on the slip or store, so a
-        ' new slip does not restart at white.
-        If i Mod 2 = 0 Then '//偶数の場合背景色を白に
+        ' The band colour depends only on the running counter mintBackColorCnt, not on the slip or
+        ' store, so a new slip does not restart at white.
+        If mintBackColorCnt Mod 2 = 0 Then '//偶数の場合背景色を白に
             Me.Detail.BackColor = System.Drawing.Color.White
         Else '//奇数の場合背景色をグレイに
             Me.Detail.BackColor = System.Drawing.Color.WhiteSmoke
         End If
-        i = i + 1
+        mintBackColorCnt = mintBackColorCnt + 1
     End Sub
 
     ''' <summary>
@@ -584,10 +584,9 @@ Public Class RptMT2802_Out
         Dim dtbtitletmp As DataTable
         Dim dvw As DataView
         Dim strSort As String = " POSY " ' ソート文字作成
-        ' This local i shadows the field i, so the detail banding counter is not touched here.
         Dim i As Integer                ' バインド制御用
 
-        Call subdtbTilet_New_Set(dtbwork) ' 検索条件を登録するテーブルのフォーマット
+        Call subdtbTitle_New_Set(dtbwork) ' 検索条件を登録するテーブルのフォーマット
 
         ' Starts at -1 so that after Sub検索条件格納 it holds the index of the last condition row,
         ' Rows.Count - 1. With no conditions it stays -1 and no slot is filled.
@@ -741,7 +740,7 @@ Public Class RptMT2802_Out
     ''' Defines the condition table schema. The defaults mean a row that never sets TO or TOFLAG
     ''' gets "" and 0, and TOFLAG 0 keeps its range-end label hidden.
     ''' </summary>
-    Private Sub subdtbTilet_New_Set(ByRef dtbtitle As DataTable)
+    Private Sub subdtbTitle_New_Set(ByRef dtbtitle As DataTable)
         dtbtitle.Clear()
         dtbtitle.Columns.Add("NAME", GetType(String))       ' 見出し名
         dtbtitle.Columns.Add("POSY", GetType(Int32))        ' 表示位置
@@ -766,8 +765,8 @@ Public Class RptMT2802_Out
 
         Dim drrTitle As DataRow
 
-        ' The loop variable shadows the field i, and the index also selects gudt項目Data(i). Items
-        ' are visited in number order; display order comes only from POSY.
+        ' The index selects gudt項目Data(i). Items are visited in number order; display order
+        ' comes only from POSY.
         For i As Integer = 1 To 23
             With gFrmプリント範囲
                 Select Case i
