@@ -618,16 +618,16 @@ Public Class RptMT2802_Out
 
         dtbwork = Nothing
 
-        Dim intInfoA As Integer
+        Dim intRbnNo As Integer
         '***************************************
         'ヘッダー備考欄ラジオボタン設定
         '***************************************
         'ラジオボタン選択状態のヘッダーインデックス
-        intInfoA = 2       'インデックス設定
+        intRbnNo = 2       'インデックス設定
 
         ' Radio entry 2 goes to lbl11, and entry 1 (below) goes to lbl12. The label is only made
         ' visible here, never hidden, so an unflagged entry keeps its designed visibility.
-        If gudtラジオボックス項目Data(intInfoA).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(intRbnNo).mintFlag = 1 Then
             Me.lbl11.Visible = True
 
             ' The text is the group name, two spaces, then the option name chosen by gintRbn2_Type
@@ -635,74 +635,74 @@ Public Class RptMT2802_Out
             ' designed text showing on a visible label.
             Select Case gintRbn2_Type
                 Case 1
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm1
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm1
                 Case 2
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm2
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm2
                 Case 3
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm3
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm3
                 Case 4
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm4
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm4
                 Case 5
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm5
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm5
                 Case 6
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm6
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm6
                 Case 7
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm7
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm7
                 Case 8
-                    Me.lbl11.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm8
+                    Me.lbl11.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm8
             End Select
         End If
 
         ' Radio entry 1 goes to lbl12, using gintRbn1_Type.
-        intInfoA = 1       'インデックス設定
+        intRbnNo = 1       'インデックス設定
 
-        If gudtラジオボックス項目Data(intInfoA).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(intRbnNo).mintFlag = 1 Then
             Me.lbl12.Visible = True
 
             Select Case gintRbn1_Type
                 Case 1
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm1
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm1
                 Case 2
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm2
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm2
                 Case 3
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm3
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm3
                 Case 4
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm4
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm4
                 Case 5
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm5
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm5
                 Case 6
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm6
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm6
                 Case 7
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm7
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm7
                 Case 8
-                    Me.lbl12.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm8
+                    Me.lbl12.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm8
             End Select
         End If
 
         ' Radio entry 3 goes to lbl13, using gintRbn3_Type.
-        intInfoA = 3         'インデックス設定
+        intRbnNo = 3         'インデックス設定
 
-        If gudtラジオボックス項目Data(intInfoA).mintFlag = 1 Then
+        If gudtラジオボックス項目Data(intRbnNo).mintFlag = 1 Then
 
             Me.lbl13.Visible = True
 
             Select Case gintRbn3_Type
                 Case 1
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm1
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm1
                 Case 2
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm2
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm2
                 Case 3
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm3
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm3
                 Case 4
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm4
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm4
                 Case 5
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm5
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm5
                 Case 6
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm6
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm6
                 Case 7
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm7
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm7
                 Case 8
-                    Me.lbl13.Text = gudtラジオボックス項目Data(intInfoA).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intInfoA).mstrchkNm8
+                    Me.lbl13.Text = gudtラジオボックス項目Data(intRbnNo).mstrGbxNm & Microsoft.VisualBasic.Space(2) & gudtラジオボックス項目Data(intRbnNo).mstrchkNm8
             End Select
         End If
 
