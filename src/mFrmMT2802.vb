@@ -1,6 +1,6 @@
 Imports System.Xml.Serialization
 Imports System.Data.OleDb
-Imports ActiveReports
+Imports DataDynamics.ActiveReports
 Imports System.IO
 Imports System.Text
 Imports System.Data.OracleClient
