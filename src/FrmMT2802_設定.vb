@@ -10,8 +10,8 @@ Public Class FrmMT2802_設定
     Inherits System.Windows.Forms.Form
 
     Private lstプリンター As New ListBox With {.Dock = DockStyle.Fill}
-    Private WithEvents btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom}
-    Private WithEvents btnCancel As New Button With {.Text = "キャンセル", .Dock = DockStyle.Bottom}
+    Private WithEvents btnOK As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .AutoSize = True}
+    Private WithEvents btnCancel As New Button With {.Text = "キャンセル", .Dock = DockStyle.Bottom, .AutoSize = True}
 
     Public Sub New()
         MyBase.New()
